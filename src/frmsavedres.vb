@@ -15,6 +15,9 @@ Public Class frmsavedres
     Dim intansidind, intQidInd As Int16
 
     Private Sub getconn()
+        If con.State <> ConnectionState.Open Then
+            con.Open()
+        End If
     End Sub
 
     Private Sub frmsavedres_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -45,16 +48,16 @@ Public Class frmsavedres
         strcandname = gstrcname
         intcandid = gintcid
 
-        ' Both branches filter by user name and [Index]. Only this branch sorts its rows.
+        ' Both branches filter by candidate name and [Index]. Only this branch sorts its rows.
         If gblnmuser = True Then
             'get the saved results
-            Dim sda As New OleDbDataAdapter("SELECT CandidateName,ExamName,ExDate,ExTime,Score,Percentage,Result FROM Muser_ResultsBrief where UserName = ? and [Index]=" & intcandid & " order by Index ", con)
+            Dim sda As New OleDbDataAdapter("SELECT CandidateName,ExamName,ExDate,ExTime,Score,Percentage,Result FROM Muser_ResultsBrief where CandidateName = ? and [Index]=" & intcandid & " order by [Index] ", con)
             sda.SelectCommand.Parameters.AddWithValue("?", strcandname & "")
             sda.Fill(ds, "Muser_ResultsBrief")
             dgsavedres.DataSource = ds.Tables("Muser_ResultsBrief")
         Else
             'get the saved results
-            Dim sda As New OleDbDataAdapter("SELECT CandidateName,ExamName,ExDate,ExTime,Score,Percentage,Result FROM ResultsBrief where UserName = ? and [Index]= " & intcandid, con)
+            Dim sda As New OleDbDataAdapter("SELECT CandidateName,ExamName,ExDate,ExTime,Score,Percentage,Result FROM ResultsBrief where CandidateName = ? and [Index]= " & intcandid, con)
             sda.SelectCommand.Parameters.AddWithValue("?", strcandname & "")
             sda.Fill(ds, "ResultsBrief")
             dgsavedres.DataSource = ds.Tables("ResultsBrief")

@@ -1,0 +1,20 @@
+-- The tables and columns that the program's SQL names. The build makes SimulationExam.mdb from it.
+CREATE TABLE ResultsBrief (CandidateName TEXT, [Index] INTEGER, ExamName TEXT, ExDate DATETIME, ExTime DATETIME, Score INTEGER, PassScore INTEGER, MaxScore INTEGER, Percentage DOUBLE, Result TEXT, FileName TEXT);
+CREATE TABLE Muser_ResultsBrief (CandidateName TEXT, [Index] INTEGER, ExamName TEXT, ExDate DATETIME, ExTime DATETIME, Score INTEGER, PassScore INTEGER, MaxScore INTEGER, Percentage DOUBLE, Result TEXT, FileName TEXT);
+CREATE TABLE QuestIds ([Index] INTEGER, QId INTEGER);
+CREATE TABLE AnsIds ([Index] INTEGER, AnsId INTEGER, Qid INTEGER);
+CREATE TABLE AnsSelected (QId INTEGER, Answer INTEGER);
+CREATE TABLE User_Notes (Qid INTEGER, notesfor_ques TEXT);
+CREATE TABLE Testlet_ScAns (Qid INTEGER, SubQid INTEGER, AnsId INTEGER, AnsSel INTEGER);
+CREATE TABLE Simlet_Ans (Qid INTEGER, SubQid INTEGER, AnsId INTEGER, AnsSel INTEGER);
+CREATE TABLE Simulator_Commands (QId INTEGER, [Index] INTEGER, CmdTyped BOOLEAN);
+CREATE TABLE DragNDrop (Qid INTEGER, AnsSrno INTEGER, AnsSel INTEGER, AnsRand INTEGER);
+CREATE TABLE DragDropType1 (Qid INTEGER, AnsSrNo INTEGER, AnsSel INTEGER, AnsRnd INTEGER);
+CREATE TABLE DragNDrop1 (Qid INTEGER, AnsInd INTEGER, AnsSel TEXT);
+CREATE TABLE accpoint_wireless (qid INTEGER, wireless_conf TEXT, wireless_netmode TEXT, wireless_netname TEXT, wireless_channel TEXT, wireless_broadcast TEXT, wireless_secmode TEXT, wireless_macfilter TEXT, hostname TEXT, wireless_secpass TEXT, userstatus BOOLEAN);
+CREATE TABLE accpoint_macfilter (qid INTEGER, devname TEXT, clientmacaddr TEXT, permit BOOLEAN, deny BOOLEAN, userstatus BOOLEAN);
+CREATE TABLE tbl_wirelesscontroller_qusans (qid INTEGER, userans TEXT);
+CREATE TABLE tbl_qosprofile (qid INTEGER, qos_profname TEXT, qos_description TEXT, qos_prottype TEXT, userstatus BOOLEAN, AnsCor BOOLEAN);
+CREATE TABLE tbl_wlans (qid INTEGER, wlantype TEXT, wlanprofname TEXT, wlanSSID TEXT, wlanid INTEGER, wlanstatus BOOLEAN, radiopolicy TEXT, interfacegroup TEXT, mcastvlanfeature BOOLEAN, broadcastssid BOOLEAN, layer2security TEXT, macfiltering BOOLEAN, wpapolicy BOOLEAN, wpa2policy BOOLEAN, wpa2encryption TEXT, authkeymgmt TEXT, pskformat TEXT, pskvalue TEXT, qosvalue TEXT, WMMpolicy TEXT, apcac BOOLEAN, clientcac BOOLEAN, maxallowclient INTEGER, userstatus BOOLEAN, Anscor BOOLEAN);
+CREATE TABLE tbl_controller_interfacedetails (qid INTEGER, int_name TEXT, mac_add TEXT, port_num INTEGER, vlan_identifier INTEGER, ip_add TEXT, net_mask TEXT, gateway TEXT, primarydhcpserver TEXT, secdhcpserver TEXT, aclname TEXT, userstatus BOOLEAN, Anscor BOOLEAN);
+CREATE TABLE tbl_radiusauthentication (qid INTEGER, serv_index INTEGER, server_address TEXT, sharedsecretformat TEXT, sharedscrettext TEXT, keywrap BOOLEAN, portnum INTEGER, serverstatus BOOLEAN, supportrfc BOOLEAN, servertimeout INTEGER, networkuser BOOLEAN, Management BOOLEAN, ipsec BOOLEAN, userstatus BOOLEAN, AnsCor BOOLEAN);
