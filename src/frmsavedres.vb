@@ -384,7 +384,7 @@ Public Class frmsavedres
         Dim objCmd As OleDbCommand
         ' Marks command number intValue of the current question as typed. delete_tableentry has
         ' already set every command back to No.
-        objCmd = New OleDbCommand("UPDATE Simulator_Commands SET CmdTyped  = yes where QId = " & intQid & " and Index = " & intValue, con)
+        objCmd = New OleDbCommand("UPDATE Simulator_Commands SET CmdTyped  = yes where QId = " & intQid & " and [Index] = " & intValue, con)
         objCmd.ExecuteNonQuery()
     End Sub
     Private Sub proctoinsert_dragdroptype2table(ByVal strnline As String)
@@ -585,6 +585,8 @@ Public Class frmsavedres
         objcmd = New OleDbCommand("update DragNDrop set AnsSel=0", con)
         objcmd.ExecuteNonQuery()
         objcmd = New OleDbCommand("update DragNDrop1 set AnsSel=null", con)
+        objcmd.ExecuteNonQuery()
+        objcmd = New OleDbCommand("update DragDropType1 set AnsSel=0", con)
         objcmd.ExecuteNonQuery()
     End Sub
 
@@ -930,7 +932,7 @@ Public Class frmsavedres
         stat = CType(arr(15), Boolean)
 
         Dim objcmd As OleDbCommand
-        objcmd = New OleDbCommand("insert into tbl_controller_interfacedetails(int_name,mac_add,port_num,vlan_identifier,ip_add,net_mask,gateway,primarydhcpserver,secdhcpserver,aclname,qid,userstatus,Anscor) values(?,?," & portnum & "," & vlanident & ",?,?,?,?,?,?," & intQid & "," & stat & "," & bansCor & ")", con)
+        objcmd = New OleDbCommand("insert into tbl_controller_interfacedetails(int_name,mac_add,port_num,vlan_identifier,ip_add,net_mask,gateway,primarydhcpserver,secdhcpserver,aclname,qid,userstatus,Anscor) values(?,?," & strportnum & "," & vlanident & ",?,?,?,?,?,?," & intQid & "," & stat & "," & bansCor & ")", con)
         objcmd.Parameters.AddWithValue("?", inter_name)
         objcmd.Parameters.AddWithValue("?", macadd)
         objcmd.Parameters.AddWithValue("?", ipadd)

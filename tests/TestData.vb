@@ -45,6 +45,11 @@ Public MustInherit Class TestData
         End Using
     End Function
 
+    ''' <summary>A table's rows, as "value|value;value|value".</summary>
+    Protected Function Dump(ByVal table As String) As String
+        Return String.Join(";", Query("SELECT * FROM " & table).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)))
+    End Function
+
     ''' <summary>A saved result of candidate name/id in table, with its file if lines are given.</summary>
     Protected Sub AddResult(ByVal table As String, ByVal name As String, ByVal id As Integer, ByVal exam As String, ByVal fileName As String, ParamArray lines() As String)
         Execute("INSERT INTO " & table & " (CandidateName,[Index],ExamName,ExDate,ExTime,Score,PassScore,MaxScore,Percentage,Result,FileName) VALUES (?,?,?,?,?,?,?,?,?,?,?)",
