@@ -624,7 +624,10 @@ Public Class frmsavedres
                         objcmd.Parameters.AddWithValue("?", gstrcname & "")
 
                         objreader = objcmd.ExecuteReader()
-                        objreader.Read()
+                        ' The records come in the grid's order, so row i's record is the (i + 1)th.
+                        For intrec As Integer = 0 To i
+                            objreader.Read()
+                        Next
                         strFName = objreader.Item("FileName")
                         'is the file present
                         Dim filepath As String

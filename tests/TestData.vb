@@ -73,19 +73,22 @@ Public MustInherit Class TestData
             .Invoke(frm.dgsavedres, {New DataGridViewCellEventArgs(0, row)})
     End Sub
 
-    ''' <summary>Answers each message box that opens with answer; returns how many there were.</summary>
-    Protected Function AnswerMessageBoxes(ByVal answer As DialogResult, ByVal action As Action) As Integer
-        Dim count As Integer
+    ''' <summary>
+    ''' Runs action, answering each message box that it opens; returns the boxes' texts (Mono's
+    ''' message box keeps its text in msgbox_text).
+    ''' </summary>
+    Protected Function AnswerMessageBoxes(ByVal answer As DialogResult, ByVal action As Action) As List(Of String)
+        Dim texts As New List(Of String)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
                                    For Each form As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                       count += 1
+                                       texts.Add(form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form))
                                        form.DialogResult = answer
                                    Next
                                End Sub
         timer.Start()
         action()
         timer.Dispose()
-        Return count
+        Return texts
     End Function
 End Class
