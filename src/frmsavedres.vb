@@ -588,6 +588,16 @@ Public Class frmsavedres
         objcmd.ExecuteNonQuery()
         objcmd = New OleDbCommand("update DragDropType1 set AnsSel=0", con)
         objcmd.ExecuteNonQuery()
+        objcmd = New OleDbCommand("DELETE * from accpoint_wireless", con)
+        objcmd.ExecuteNonQuery()
+        objcmd = New OleDbCommand("DELETE * from accpoint_macfilter", con)
+        objcmd.ExecuteNonQuery()
+        objcmd = New OleDbCommand("DELETE * from tbl_wlans", con)
+        objcmd.ExecuteNonQuery()
+        objcmd = New OleDbCommand("DELETE * from tbl_controller_interfacedetails", con)
+        objcmd.ExecuteNonQuery()
+        objcmd = New OleDbCommand("DELETE * from tbl_radiusauthentication", con)
+        objcmd.ExecuteNonQuery()
     End Sub
 
     Private Sub butdelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butdelete.Click
@@ -629,6 +639,7 @@ Public Class frmsavedres
                             objreader.Read()
                         Next
                         strFName = objreader.Item("FileName")
+                        objreader.Close()
                         'is the file present
                         Dim filepath As String
                         filepath = App_path() & "\results\" & strFName
@@ -882,7 +893,7 @@ Public Class frmsavedres
         Dim objcmd As OleDbCommand
         ' The profile name is bound last because its '?' is in the WHERE clause, after all the SET
         ' marks.
-        objcmd = New OleDbCommand("update tbl_wlans set wlanstatus=" & strwlan_status & ",radiopolicy=?,interfacegroup=?,mcastvlanfeature =" & strwlan_mcastvlan & ",broadcastssid=" & strwlan_broadcast & ",layer2security=?,macfiltering=" & strwlan_mac_filt & ",wpapolicy=" & strwlan_wpapol & ",wpa2policy=" & strwlan_wPA2Pol & ",wpa2encryption=?,authkeymgmt=?,pskformat=?,pskvalue=?,qosvalue=?,WMMpolicy=?,apcac=" & strwlan_apcac & ",clientcac=" & strwlan_clientcac & ",maxallowclient=" & strwlan_maxallowclient & ",Anscor=" & bansCor & " where wlanprofname=? and qid=" & intQid, con)
+        objcmd = New OleDbCommand("update tbl_wlans set wlanstatus=" & strwlan_status & ",radiopolicy=?,interfacegroup=?,mcastvlanfeature =" & strwlan_mcastvlan & ",broadcastssid=" & strwlan_broadcast & ",layer2security=?,macfiltering=" & strwlan_mac_filt & ",wpapolicy=" & strwlan_wpapol & ",wpa2policy=" & strwlan_wPA2Pol & ",wpa2encryption=?,authkeymgmt=?,pskformat=?,pskvalue=?,qosvalue=?,WMMpolicy=?,apcac=" & strwlan_apcac & ",clientcac=" & strwlan_clientcac & ",maxallowclient=" & strwlan_maxallowclient & ",userstatus=" & statwlanprofcreate & ",Anscor=" & bansCor & " where wlanprofname=? and qid=" & intQid, con)
         objcmd.Parameters.AddWithValue("?", strwlan_rad_pol)
         objcmd.Parameters.AddWithValue("?", strwlan_interfacegrp)
         objcmd.Parameters.AddWithValue("?", strwlan_sec_layer2sec)

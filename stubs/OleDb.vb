@@ -89,6 +89,10 @@ Namespace Global.System.Data.OleDb
             Return position < rows.Count
         End Function
 
+        ' The rows are held in memory, so closing releases nothing.
+        Public Sub Close()
+        End Sub
+
         Default Public ReadOnly Property Item(ByVal name As String) As Object
             Get
                 Return rows(position)(name)

@@ -26,7 +26,7 @@ Public Class OpenResultTests
             "sim1field1: on#mixed#lab#6#True#wpa2#False#AP1#secret", "sim1macdet#aa.bb.cc-True-False#end",
             "wlcdet#qos#1#gold#video#udp#x#True#True",
             "wlcdet#wlan#create#WLAN#prof1#lab#5#True#none#grp#False#True#wpa#False#True#True#aes#psk#ascii#key#silver#allowed#False#False#20#x#True#True",
-            "wlcdet#wlan#enabledisable#WLAN#prof1#lab#5#False#none#grp#False#True#wpa#False#True#True#aes#psk#ascii#key#gold#allowed#False#False#30#x#True#True",
+            "wlcdet#wlan#remove#WLAN#prof1#lab#5#False#none#grp#False#True#wpa#False#True#True#aes#psk#ascii#key#gold#allowed#False#False#30#x#False#True",
             "wlcdet#controller#2#mgmt#00:11:22#x#10#192.0.2.2#255.255.255.0#192.0.2.1#192.0.2.3#192.0.2.4#acl1#x#True#False",
             "wlcdet#radius#1#2#192.0.2.5#hex#secret#True#1812#True#False#5#True#False#True#x#True#False",
             "removewlcdet#x#a#b#c")
@@ -47,7 +47,7 @@ Public Class OpenResultTests
         Assert.Equal("101|on|mixed|lab|6|True|wpa2|False|AP1|secret|True", Dump("accpoint_wireless"))
         Assert.Equal("101|AP1|aa.bb.cc|True|False|True", Dump("accpoint_macfilter"))
         Assert.Equal("101|gold|video|udp|True|True", Dump("tbl_qosprofile"))
-        Assert.Equal("101|WLAN|prof1|lab|5|False|none|grp|False|True|wpa|False|True|True|aes|psk|ascii|key|gold|allowed|False|False|30|True|True", Dump("tbl_wlans"))
+        Assert.Equal("101|WLAN|prof1|lab|5|False|none|grp|False|True|wpa|False|True|True|aes|psk|ascii|key|gold|allowed|False|False|30|False|True", Dump("tbl_wlans"))
         Assert.Equal("101|mgmt|00:11:22|2|10|192.0.2.2|255.255.255.0|192.0.2.1|192.0.2.3|192.0.2.4|acl1|False|True", Dump("tbl_controller_interfacedetails"))
         Assert.Equal("101|2|192.0.2.5|hex|secret|True|1812|True|False|5|True|False|True|True|False", Dump("tbl_radiusauthentication"))
         Assert.Equal("101|a#b#c", Dump("tbl_wirelesscontroller_qusans"))
@@ -90,6 +90,9 @@ Public Class OpenResultTests
         Execute("UPDATE DragNDrop SET AnsSel=3")
         Execute("UPDATE DragDropType1 SET AnsSel=2")
         Execute("UPDATE DragNDrop1 SET AnsSel='B'")
+        For Each table As String In {"accpoint_wireless", "accpoint_macfilter", "tbl_wlans", "tbl_controller_interfacedetails", "tbl_radiusauthentication"}
+            Execute("INSERT INTO " & table & " (qid) VALUES (101)")
+        Next
         AddResult("ResultsBrief", "Asha Rao", 7, "No file", "gone.qus")
 
         DoubleClickRow(ShowSavedResults("Asha Rao", 7), 0)
@@ -101,6 +104,7 @@ Public Class OpenResultTests
         Assert.Equal("101|1|0|0", Dump("DragNDrop"))
         Assert.Equal("101|1|0|0", Dump("DragDropType1"))
         Assert.Equal("101|1|", Dump("DragNDrop1"))
+        Assert.Equal("", Dump("accpoint_wireless") & Dump("accpoint_macfilter") & Dump("tbl_wlans") & Dump("tbl_controller_interfacedetails") & Dump("tbl_radiusauthentication"))
         Assert.Equal("Exam Name: No file", Application.OpenForms.OfType(Of frmgrade)().Single().lblexamname.Text)
         Assert.True(gblnResOpen)
     End Sub
