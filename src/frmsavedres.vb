@@ -910,7 +910,6 @@ Public Class frmsavedres
         Dim arr() As String
         Dim inter_name, macadd As String
         Dim strportnum As Integer
-        Dim portnum As Integer
         Dim vlanident As Integer
         Dim ipadd, netmask, gateway, dhcpServ1, dhcpServ2, acl_name As String
 
